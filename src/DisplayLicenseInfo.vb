@@ -16,7 +16,7 @@ Public Class DisplayLicenseInfo
     Private Sub DisplayMessage()
         ' Any other response code leaves the message box empty.
         Select Case ldResponse.ResponseCode
-            Case Logger.ResponseCodes.SupportAgreementExpired
+            Case Logger.ResponseCodes.Expired
                 rtbMessage.Text = "Your Support Agreement Has Expired." + Environment.NewLine + Environment.NewLine + "You will no longer receive updates or support services until the agreement is renewed." + Environment.NewLine + Environment.NewLine + "Click the ""Continue"" button below to exit this message and resume using the application." + Environment.NewLine + Environment.NewLine + "Please Contact Us if you think you have received this message in error or would like to renew your support agreement."
 
                 'Add some formatting
@@ -28,7 +28,7 @@ Public Class DisplayLicenseInfo
                 rtbMessage.SelectionColor = Color.Red
                 ' Clearing the selection leaves the caret at the start with nothing highlighted.
                 rtbMessage.Select(0, 0)
-            Case Logger.ResponseCodes.SupportAgreementExpiresSoon
+            Case Logger.ResponseCodes.Unexpired
                 rtbMessage.Text = "Your Support Agreement is About to Expire." + Environment.NewLine + Environment.NewLine + "Your support agreement will expire soon. To continue receiving updates and support services, please renew your agreement before it expires." + Environment.NewLine + Environment.NewLine + "Click the ""Continue"" button below to exit this message and resume using the application." + Environment.NewLine + Environment.NewLine + "Please Contact Us if you think you have received this message in error or would like to renew your support agreement."
 
                 'Add some formatting

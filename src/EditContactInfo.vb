@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Net
-Imports Logger
+Imports SOPLogData.Logger
 Imports Newtonsoft.Json
 
 Public Class EditContactInfo

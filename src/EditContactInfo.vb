@@ -165,7 +165,7 @@ Public Class EditContactInfo
 
         Try
 
-            Dim Url As String = String.Format("https://auth.bluefield.example/api/SOPLogContactInfoUpdated")
+            Dim Url As String = String.Format(My.Settings.ContactInfoUpdatedURL)
 
             Dim dataToSend As String = JsonConvert.SerializeObject(adNotify)
             Dim content As Byte() = System.Text.Encoding.UTF8.GetBytes(dataToSend)

@@ -11,7 +11,6 @@ Public Class Logger
     ''' ShowSupportAgreement reads this file's whole content as a date string.
     ''' </summary>
     Public Const supportAgreementFileLocation As String = "c:\users\public\second opinion\SAR.dat"
-    Public Const SOEAuthURLPrefix As String = "https://licensing.example/api/"
 
 
     <System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=CharSet.Unicode, SetLastError:=True)>
@@ -173,6 +172,7 @@ Public Class Logger
                     End If
                 End If
                 If showAgreement Then
+                    Dim dli As New DisplayLicenseInfo(resp, logData)
                 End If
             End If
         End Sub
@@ -285,7 +285,7 @@ Public Class Logger
 
         Private Function SendLogData(ByVal logData As LogData) As SendLogDataResponseClass
             Try
-                Dim chatURL As String = SOEAuthURLPrefix + "SOPLog"
+                Dim chatURL As String = My.Settings.SOEAuthURLPrefix + "SOPLog"
                 Dim sendData As String
                 ' LogData property names become the JSON keys, so renaming a property changes the
                 ' payload.

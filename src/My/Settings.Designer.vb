@@ -43,6 +43,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://licensing.example/api/")> _
+        Public ReadOnly Property SOEAuthURLPrefix() As String
+            Get
+                Return CType(Me("SOEAuthURLPrefix"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://auth.bluefield.example/api/SOPLogContactInfoUpdated")> _
+        Public ReadOnly Property ContactInfoUpdatedURL() As String
+            Get
+                Return CType(Me("ContactInfoUpdatedURL"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

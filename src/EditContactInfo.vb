@@ -93,7 +93,7 @@ Public Class EditContactInfo
 
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             Dim columnName As String = dataGridViewContacts.Columns(e.ColumnIndex).Name
-            Dim newValue = dataGridViewContacts.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+            Dim newValue = dataGridViewContacts.Rows(e.RowIndex).Cells(e.ColumnIndex).EditedFormattedValue
 
             ' Get or create the contact object associated with the row
             Dim tempContact As New ContactInformation()

@@ -18,8 +18,8 @@ Friend Class DbfTable
         Dim data As Byte() = File.ReadAllBytes(path)
         Dim encoding As Encoding = Encoding.GetEncoding(1252)
         Dim recordCount As Integer = BitConverter.ToInt32(data, 4)
-        Dim headerLength As Integer = BitConverter.ToInt16(data, 8)
-        Dim recordLength As Integer = BitConverter.ToInt16(data, 10)
+        Dim headerLength As Integer = BitConverter.ToUInt16(data, 8)
+        Dim recordLength As Integer = BitConverter.ToUInt16(data, 10)
 
         ' Field descriptors are 32 bytes each from offset 32, up to a 0x0D terminator. Each
         ' record starts with its deletion flag, then the fields in order.

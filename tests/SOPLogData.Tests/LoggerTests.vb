@@ -6,10 +6,9 @@ Public Class LoggerTests
         Return New JObject From {{"ResponseCode", CInt(code)}, {"ExpirationDt", Date.Now.AddDays(expiresInDays)}, {"ContactsJSON", "[]"}}.ToString()
     End Function
 
-    Private Shared Function CloseEach(ByVal f As Form) As Boolean
+    Private Shared Sub CloseEach(ByVal f As Form)
         Click(f, "btnClose")
-        Return True
-    End Function
+    End Sub
 
     <Fact>
     Public Sub DoWorkPostsTheSiteDataAndReturnsTheServersCode()

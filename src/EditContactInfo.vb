@@ -29,8 +29,8 @@ Public Class EditContactInfo
     End Sub
 
     Private Sub RefreshDataGridView()
-        dataGridViewContacts.Columns.Clear()
         dataGridViewContacts.Rows.Clear()
+        dataGridViewContacts.Columns.Clear()
 
         ' Set up column headers
         dataGridViewContacts.Columns.Add("Firstname", "Firstname")

@@ -63,6 +63,28 @@ Public Class EditContactInfoTests
     End Sub
 
     <Fact>
+    Public Sub DeletingWithAMouseClickKeepsTheEditorWorking()
+        Using server As New TestServer("true")
+            Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}
+            Answering(Sub()
+                          Dim editor As New EditContactInfo(resp, New Logger.LogData)
+                      End Sub,
+                      Sub(f)
+                          ' A mouse click makes the Delete cell current and leaves it pressed.
+                          Dim grid = Find(Of DataGridView)(f, "dataGridViewContacts")
+                          Dim button As Integer = grid.Columns("DeleteButtonColumn").Index
+                          grid.CurrentCell = grid.Rows(1).Cells(button)
+                          Dim onMouseDown As MethodInfo = GetType(DataGridView).GetMethod("OnCellMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+                          onMouseDown.Invoke(grid, {New DataGridViewCellMouseEventArgs(button, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+                          ClickDelete(grid, 1)
+                          Click(f, "btnClose")
+                      End Sub)
+            Dim saved = JsonConvert.DeserializeObject(Of List(Of Logger.ContactInformation))(resp.ContactsJSON)
+            Assert.Equal({"Ann"}, saved.Select(Function(c) c.Firstname))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelAndUnchangedSavePostNothing()
         Using server As New TestServer("true")
             Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}

@@ -121,7 +121,8 @@ Public Class Logger
             Dim logData As New LogData
             logData.DBPath = databasePath
             logData.DOCPath = documentPath
-            logData.Version = GetVersionFromVersionINI()
+            ' A missing version.ini, or a version that is not a whole number, leaves Version 0.
+            Integer.TryParse(GetVersionFromVersionINI(), logData.Version)
             GetSiteInfo(logData)
             GetXDocRecordCount(logData)
             GetDeletedXDocRecordCount(logData)

@@ -32,6 +32,19 @@ Public Class LoggerTests
     End Sub
 
     <Theory>
+    <InlineData(Nothing)>
+    <InlineData("12.0.5")>
+    Public Sub AVersionThatIsNoWholeNumberIsSentAsZero(ByVal version As String)
+        UseInstallationCopy()
+        Dim versionINI As String = Path.Combine("c:\users\public\second opinion\", "version.ini")
+        If version Is Nothing Then File.Delete(versionINI) Else File.WriteAllText(versionINI, "[VersionInfo]" & vbCrLf & "CurrentVersion=" & version)
+        Using server As New TestServer(Reply(Logger.ResponseCodes.Unexpired, 90))
+            Assert.Equal(Logger.ResponseCodes.Unexpired, New Logger.instance().DoWork())
+            Assert.Equal(0, CInt(JObject.Parse(server.Requests.Single().Value)("Version")))
+        End Using
+    End Sub
+
+    <Theory>
     <InlineData(Logger.ResponseCodes.Unexpired, 90, Nothing, False)>
     <InlineData(Logger.ResponseCodes.Unexpired, 45, Nothing, True)>
     <InlineData(Logger.ResponseCodes.Expired, -5, 10, False)>

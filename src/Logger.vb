@@ -306,16 +306,17 @@ Public Class Logger
                 reqStream.Write(bytes, 0, bytes.Length)
 
                 reqStream.Close()
-                Dim response As WebResponse = request.GetResponse()	' Turn around and read the response.
-                reqStream = response.GetResponseStream()
-                Dim readStream As StreamReader = New StreamReader(reqStream)
-                Dim respString As String = readStream.ReadToEnd()
-                Dim retData As SendLogDataResponseClass
-                retData = JsonConvert.DeserializeObject(Of SendLogDataResponseClass)(respString)
-                readStream.Close()
-                reqStream.Close()
-                response.Close()
-                Return retData
+                Using response As WebResponse = request.GetResponse()	' Turn around and read the response.
+                    reqStream = response.GetResponseStream()
+                    Dim readStream As StreamReader = New StreamReader(reqStream)
+                    Dim respString As String = readStream.ReadToEnd()
+                    Dim retData As SendLogDataResponseClass
+                    retData = JsonConvert.DeserializeObject(Of SendLogDataResponseClass)(respString)
+                    readStream.Close()
+                    reqStream.Close()
+                    response.Close()
+                    Return retData
+                End Using
             Catch ex As Exception
                 Dim ret As New SendLogDataResponseClass
                 ret.ResponseCode = ResponseCodes.HasError

@@ -50,7 +50,10 @@ Public Class EditContactInfo
 
         ' Populate DataGridView with contact information
         For Each contact In tempContactsList
-            dataGridViewContacts.Rows.Add({contact.Firstname, contact.Lastname, contact.Email, contact.Phone, contact.PhoneExtra})
+            ' The row keeps its contact, so a sorted grid still edits and deletes the right one.
+            Dim row As New DataGridViewRow With {.Tag = contact}
+            row.CreateCells(dataGridViewContacts, {contact.Firstname, contact.Lastname, contact.Email, contact.Phone, contact.PhoneExtra})
+            dataGridViewContacts.Rows.Add(row)
         Next
     End Sub
 
@@ -77,7 +80,7 @@ Public Class EditContactInfo
             ' Get the selected contact to delete
             Dim contactToDelete As ContactInformation
             Try
-                contactToDelete = tempContactsList(e.RowIndex)
+                contactToDelete = dataGridViewContacts.Rows(e.RowIndex).Tag
                 tempContactsList.Remove(contactToDelete)
             Catch ex As Exception
 
@@ -100,8 +103,8 @@ Public Class EditContactInfo
 
             Dim newContact As Boolean = True
 
-            If tempContactsList.Count > e.RowIndex Then
-                tempContact = tempContactsList(e.RowIndex)
+            If dataGridViewContacts.Rows(e.RowIndex).Tag IsNot Nothing Then
+                tempContact = dataGridViewContacts.Rows(e.RowIndex).Tag
                 newContact = False
             End If
 
@@ -119,7 +122,10 @@ Public Class EditContactInfo
                     tempContact.PhoneExtra = If(newValue IsNot Nothing, newValue.ToString(), "")
             End Select
 
-            If newContact Then tempContactsList.Add(tempContact)
+            If newContact Then
+                tempContactsList.Add(tempContact)
+                dataGridViewContacts.Rows(e.RowIndex).Tag = tempContact
+            End If
         End If
 
     End Sub

@@ -24,6 +24,15 @@ Public Class EditContactInfoTests
         onContentClick.Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("DeleteButtonColumn").Index, row)})
     End Sub
 
+    ''' <summary>
+    ''' Opens the editor as the support-agreement dialog does and hands each form that opens to answer.
+    ''' </summary>
+    Private Shared Function Edit(ByVal resp As Logger.SendLogDataResponseClass, ByVal answer As Action(Of Form)) As List(Of Form)
+        Return Answering(Sub()
+                             Dim editor As New EditContactInfo(resp, New Logger.LogData)
+                         End Sub, answer)
+    End Function
+
     <Fact>
     Public Sub SavedEditsArePostedAndShownInTheDialog()
         Using server As New TestServer("true")
@@ -66,21 +75,33 @@ Public Class EditContactInfoTests
     Public Sub DeletingWithAMouseClickKeepsTheEditorWorking()
         Using server As New TestServer("true")
             Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}
-            Answering(Sub()
-                          Dim editor As New EditContactInfo(resp, New Logger.LogData)
-                      End Sub,
-                      Sub(f)
-                          ' A mouse click makes the Delete cell current and leaves it pressed.
-                          Dim grid = Find(Of DataGridView)(f, "dataGridViewContacts")
-                          Dim button As Integer = grid.Columns("DeleteButtonColumn").Index
-                          grid.CurrentCell = grid.Rows(1).Cells(button)
-                          Dim onMouseDown As MethodInfo = GetType(DataGridView).GetMethod("OnCellMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-                          onMouseDown.Invoke(grid, {New DataGridViewCellMouseEventArgs(button, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
-                          ClickDelete(grid, 1)
-                          Click(f, "btnClose")
-                      End Sub)
-            Dim saved = JsonConvert.DeserializeObject(Of List(Of Logger.ContactInformation))(resp.ContactsJSON)
-            Assert.Equal({"Ann"}, saved.Select(Function(c) c.Firstname))
+            Edit(resp, Sub(f)
+                           ' A mouse click makes the Delete cell current and leaves it pressed.
+                           Dim grid = Find(Of DataGridView)(f, "dataGridViewContacts")
+                           Dim button As Integer = grid.Columns("DeleteButtonColumn").Index
+                           grid.CurrentCell = grid.Rows(1).Cells(button)
+                           Dim onMouseDown As MethodInfo = GetType(DataGridView).GetMethod("OnCellMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           onMouseDown.Invoke(grid, {New DataGridViewCellMouseEventArgs(button, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+                           ClickDelete(grid, 1)
+                           Click(f, "btnClose")
+                       End Sub)
+            Assert.Equal({"Ann"}, resp.Contacts.Select(Function(c) c.Firstname))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASortedGridEditsAndDeletesEachRowsOwnContact()
+        Using server As New TestServer("true")
+            Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}
+            Edit(resp, Sub(f)
+                           ' As two clicks on the Firstname header: Bo's row comes first.
+                           Dim grid = Find(Of DataGridView)(f, "dataGridViewContacts")
+                           grid.Sort(grid.Columns("Firstname"), ComponentModel.ListSortDirection.Descending)
+                           Type(grid, 0, "Email", "bo@b.example")
+                           ClickDelete(grid, 1)
+                           Click(f, "btnClose")
+                       End Sub)
+            Assert.Equal({"Bo:bo@b.example"}, resp.Contacts.Select(Function(c) c.Firstname & ":" & c.Email))
         End Using
     End Sub
 
@@ -88,15 +109,11 @@ Public Class EditContactInfoTests
     Public Sub CancelAndUnchangedSavePostNothing()
         Using server As New TestServer("true")
             Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}
-            Dim logData As New Logger.LogData With {.DatagroupID = "DG-7"}
             For Each button In {"btnCancel", "btnClose"}
-                Answering(Sub()
-                              Dim editor As New EditContactInfo(resp, logData)
-                          End Sub,
-                          Sub(f)
-                              If button = "btnCancel" Then Type(Find(Of DataGridView)(f, "dataGridViewContacts"), 0, "Email", "x@a.example")
-                              Click(f, button)
-                          End Sub)
+                Edit(resp, Sub(f)
+                               If button = "btnCancel" Then Type(Find(Of DataGridView)(f, "dataGridViewContacts"), 0, "Email", "x@a.example")
+                               Click(f, button)
+                           End Sub)
             Next
             Assert.Empty(server.Requests)
             Assert.Equal(TwoContacts, resp.ContactsJSON)

@@ -142,9 +142,14 @@ Public Class EditContactInfo
         ' Check if contact info was edited
         If updatedContactsJSON <> ldResponse.ContactsJSON Then
 
+            Dim savedContactsJSON As String = ldResponse.ContactsJSON
             ldResponse.ContactsJSON = updatedContactsJSON
-            ' Contact info is edited so send to log site
-            SendUpdatedContactInfo()
+            ' Contact info is edited so send to log site. If it is not saved, the edits stay open.
+            If Not SendUpdatedContactInfo() Then
+                ldResponse.ContactsJSON = savedContactsJSON
+                MessageBox.Show("Your contact information could not be saved. Please try again, or click ""Cancel"" to discard your changes.", Text)
+                Return
+            End If
 
         End If
 

@@ -106,6 +106,26 @@ Public Class EditContactInfoTests
     End Sub
 
     <Fact>
+    Public Sub AFailedSaveSaysSoAndKeepsTheEdits()
+        Using server As New TestServer(Nothing)
+            Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}
+            Dim opened = Edit(resp, Sub(f)
+                                        If TypeOf f Is EditContactInfo Then
+                                            Type(Find(Of DataGridView)(f, "dataGridViewContacts"), 0, "Email", "x@a.example")
+                                            Click(f, "btnClose")
+                                            Assert.True(f.Visible)
+                                            Click(f, "btnCancel")
+                                        Else
+                                            f.Close()
+                                        End If
+                                    End Sub)
+            Assert.Equal(2, opened.Count)
+            Assert.Single(server.Requests)
+            Assert.Equal(TwoContacts, resp.ContactsJSON)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelAndUnchangedSavePostNothing()
         Using server As New TestServer("true")
             Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}

@@ -24,7 +24,8 @@ Public Class EditContactInfo
 
         ldResponse = logDataResponse
         ld = logData
-        tempContactsList = JsonConvert.DeserializeObject(Of List(Of ContactInformation))(ldResponse.ContactsJSON)
+        ' A response without a contacts list starts an empty one.
+        tempContactsList = If(ldResponse.Contacts, tempContactsList)
         ShowDialog()
     End Sub
 

@@ -126,6 +126,19 @@ Public Class EditContactInfoTests
     End Sub
 
     <Fact>
+    Public Sub AResponseWithoutContactsStartsAnEmptyList()
+        Using server As New TestServer("true")
+            Dim resp As New Logger.SendLogDataResponseClass
+            Edit(resp, Sub(f)
+                           Dim grid = Find(Of DataGridView)(f, "dataGridViewContacts")
+                           Type(grid, grid.NewRowIndex, "Firstname", "Cy")
+                           Click(f, "btnClose")
+                       End Sub)
+            Assert.Equal({"Cy"}, resp.Contacts.Select(Function(c) c.Firstname))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelAndUnchangedSavePostNothing()
         Using server As New TestServer("true")
             Dim resp As New Logger.SendLogDataResponseClass With {.ContactsJSON = TwoContacts}

@@ -194,21 +194,22 @@ Public Class EditContactInfo
             newStream.Write(content, 0, content.Length)
             newStream.Close()
 
-            Dim dataResponse As WebResponse = request.GetResponse()
-            newStream = dataResponse.GetResponseStream()
+            Using dataResponse As WebResponse = request.GetResponse()
+                newStream = dataResponse.GetResponseStream()
 
-            ' Get the response content
-            Dim reader As New StreamReader(newStream)
-            Dim responseFromServer As String = reader.ReadToEnd()
+                ' Get the response content
+                Dim reader As New StreamReader(newStream)
+                Dim responseFromServer As String = reader.ReadToEnd()
 
-            Dim resFromServer As Boolean = CBool(responseFromServer)
+                Dim resFromServer As Boolean = CBool(responseFromServer)
 
-            ' Process the response content
-            reader.Close()
-            newStream.Close()
-            dataResponse.Close()
+                ' Process the response content
+                reader.Close()
+                newStream.Close()
+                dataResponse.Close()
 
-            Return resFromServer
+                Return resFromServer
+            End Using
         Catch ex As Exception
             Return False
         End Try

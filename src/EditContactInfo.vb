@@ -131,7 +131,7 @@ Public Class EditContactInfo
 
     End Sub
 
-    Private Sub DisplayLicenceInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub EditContactInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SetupDataGridView()
     End Sub
 

@@ -168,18 +168,18 @@ Public Class EditContactInfo
 
     Private Function SendUpdatedContactInfo() As Boolean
 
-        Dim adNotify As New SOPLogContactInfoUpdate()
+        Dim contactInfoUpdate As New SOPLogContactInfoUpdate()
 
         ' Populate with new Information
-        adNotify.ContactsJSON = ldResponse.ContactsJSON
-        adNotify.DatagroupID = ld.DatagroupID
-        adNotify.Sites = ld.Sites
+        contactInfoUpdate.ContactsJSON = ldResponse.ContactsJSON
+        contactInfoUpdate.DatagroupID = ld.DatagroupID
+        contactInfoUpdate.Sites = ld.Sites
 
         Try
 
             Dim Url As String = String.Format(My.Settings.ContactInfoUpdatedURL)
 
-            Dim dataToSend As String = JsonConvert.SerializeObject(adNotify)
+            Dim dataToSend As String = JsonConvert.SerializeObject(contactInfoUpdate)
             Dim content As Byte() = System.Text.Encoding.UTF8.GetBytes(dataToSend)
 
             Dim request As WebRequest = HttpWebRequest.Create(Url)

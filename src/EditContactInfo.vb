@@ -177,7 +177,7 @@ Public Class EditContactInfo
 
         Try
 
-            Dim Url As String = String.Format(My.Settings.ContactInfoUpdatedURL)
+            Dim Url As String = My.Settings.ContactInfoUpdatedURL
 
             Dim dataToSend As String = JsonConvert.SerializeObject(contactInfoUpdate)
             Dim content As Byte() = System.Text.Encoding.UTF8.GetBytes(dataToSend)

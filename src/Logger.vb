@@ -286,14 +286,14 @@ Public Class Logger
 
         Private Function SendLogData(ByVal logData As LogData) As SendLogDataResponseClass
             Try
-                Dim chatURL As String = My.Settings.SOEAuthURLPrefix + "SOPLog"
+                Dim logURL As String = My.Settings.SOEAuthURLPrefix + "SOPLog"
                 Dim sendData As String
                 ' LogData property names become the JSON keys, so renaming a property changes the
                 ' payload.
                 sendData = JsonConvert.SerializeObject(logData)
                 Dim bytes() As Byte
                 bytes = System.Text.Encoding.UTF8.GetBytes(sendData)
-                Dim request As WebRequest = System.Net.WebRequest.Create(chatURL)
+                Dim request As WebRequest = System.Net.WebRequest.Create(logURL)
 
                 request.Method = "POST"
                 request.ContentType = "application/json"

@@ -299,7 +299,7 @@ Public Class Logger
                 request.ContentType = "application/json"
                 ' ContentLength must be the UTF-8 byte count, not the character count. "é" is 1
                 ' character but 2 bytes.
-                request.ContentLength = CLng(bytes.Length)
+                request.ContentLength = bytes.Length
 
                 Dim reqStream As Stream = request.GetRequestStream()
 

@@ -482,8 +482,7 @@ Public Class Logger
 
         Private Function SetProgFileDirectoryVars() As String
             ' For a 32-bit process, ProgramFiles resolves to the x86 folder.
-            Dim ret = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "Second Opinion")
-            Return ret
+            Return IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "Second Opinion")
         End Function
 
         Private Sub SetDatabasePathVars()
